@@ -27,7 +27,7 @@ Public NotInheritable Class MainPage
         ' Shared by all photos' handlers, so the photo moved last sits above the rest.
         Dim ZIndex As Integer = 0
         Dim doc As XElement = XElement.Load("photo_etc.xml")
-        For Each photoinfoElement In doc.Descendants("情報").Select(Function(item) item)
+        For Each photoinfoElement In doc.Descendants("情報")
 
             Dim photo As New Image()
             photo.Width = 640
